@@ -250,6 +250,20 @@ Public Class Form2
     Shared Function EnumDisplaySettings(ByVal deviceName As String, ByVal modeNum As Integer, ByRef devMode As DEVMODE) As Boolean
     End Function
 
+    ''' <summary>
+    ''' Each key box records the combination pressed in it, as text that Form1 turns back into the
+    ''' key it registers. A lone modifier waits for the key that goes with it.
+    ''' </summary>
+    Private Sub txtKey_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtDual.KeyDown, txtPrev.KeyDown, txtNext.KeyDown
+        e.SuppressKeyPress = True
+        If e.KeyCode = Keys.ControlKey OrElse e.KeyCode = Keys.Menu OrElse e.KeyCode = Keys.ShiftKey Then Return
+        CType(sender, TextBox).Text = New KeysConverter().ConvertToString(e.KeyData)
+    End Sub
+
+    Private Sub txtKey_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles txtDual.PreviewKeyDown, txtPrev.PreviewKeyDown, txtNext.PreviewKeyDown
+        e.IsInputKey = True
+    End Sub
+
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles ListBox1.MouseDoubleClick
         Try
             If ListBox1.SelectedItems.Count = 1 Then
