@@ -260,6 +260,8 @@ Public Class Form2
         CType(sender, TextBox).Text = New KeysConverter().ConvertToString(e.KeyData)
     End Sub
 
+    ' Every key counts as input in the key boxes, so Alt and arrow combinations reach KeyDown
+    ' instead of moving the focus.
     Private Sub txtKey_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles txtDual.PreviewKeyDown, txtPrev.PreviewKeyDown, txtNext.PreviewKeyDown
         e.IsInputKey = True
     End Sub
