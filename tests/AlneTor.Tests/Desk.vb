@@ -27,10 +27,38 @@ Module Desk
         Return main
     End Function
 
-    ''' <summary>Opens the settings from the tray menu; use works the open dialog.</summary>
-    Sub Settings(ByVal main As Form1, ByVal use As Action(Of Form2))
-        main.BeginInvoke(New MethodInvoker(Sub() use(Global.AlneTor.My.MyProject.Forms.Form2)))
-        main.SettingsToolStripMenuItem.PerformClick()
+    ''' <summary>
+    ''' Opens the settings from the tray menu. Each step works the open dialog in turn, from a timer,
+    ''' so that the dialog's own loop handles the keys and clicks in between; then it closes.
+    ''' </summary>
+    Sub Settings(ByVal main As Form1, ByVal ParamArray steps As Action(Of Form2)())
+        Dim failure As Exception = Nothing
+        Dim done As Integer = 0
+        Using timer As New System.Windows.Forms.Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub()
+                                       Dim dialog As Form2 = Global.AlneTor.My.MyProject.Forms.Form2
+                                       Try
+                                           steps(done)(dialog)
+                                           done += 1
+                                       Catch ex As Exception
+                                           failure = ex
+                                           done = steps.Length
+                                       End Try
+                                       If done = steps.Length Then
+                                           timer.Stop()
+                                           If dialog.Visible Then dialog.Close()
+                                       End If
+                                   End Sub
+            timer.Start()
+            main.SettingsToolStripMenuItem.PerformClick()
+        End Using
+        If failure IsNot Nothing Then Throw New Exception("In the settings dialog", failure)
+    End Sub
+
+    ''' <summary>Exits from the tray menu and closes the target window, if any.</summary>
+    Sub Quit(ByVal main As Form1, Optional ByVal w As Form = Nothing)
+        If w IsNot Nothing Then w.Close()
+        main.ExitToolStripMenuItem.PerformClick()
     End Sub
 
     Function Saved(ByVal order As String, Optional ByVal dual As String = "", Optional ByVal prev As String = "", Optional ByVal nextKey As String = "") As String

@@ -12,8 +12,7 @@ Public Class MoveTests
             Assert.Equal(New Point(100, 100), PressMoves("ctrl+alt+Right", w))
             Assert.True(Pump(Function() Not outline.Visible))
         Finally
-            w.Close()
-            main.ExitToolStripMenuItem.PerformClick()
+            Quit(main, w)
         End Try
     End Sub
 
@@ -28,8 +27,7 @@ Public Class MoveTests
             Assert.Equal(New Point(1700, 100), PressMoves("ctrl+alt+Left", w))
             Assert.Equal(New Point(1750, 150), Cursor.Position)
         Finally
-            w.Close()
-            main.ExitToolStripMenuItem.PerformClick()
+            Quit(main, w)
         End Try
     End Sub
 End Class
