@@ -99,12 +99,11 @@ Public Class Form2
 
         devNum = 0
         ' The first call walks adapters until it returns False. The second asks for monitor 0 of
-        ' that adapter, so only one monitor per adapter is listed.
+        ' that adapter, so only one monitor per adapter is listed, and none for an adapter without one.
         While (EnumDisplayDevices(Nothing, devNum, device, 0))
-            EnumDisplayDevices(device.DeviceName, 0, creator, 0)
 
             ' monitor 세부정보 있으면서 드라이버 설치되었으면 선택리스트 만듬
-            If creator.DeviceString <> "" Then
+            If EnumDisplayDevices(device.DeviceName, 0, creator, 0) AndAlso creator.DeviceString <> "" Then
                 ' The entry format is "adapter / monitor / device name". The saved file and
                 ' cfgMonitorArray store this same text.
                 Form2.ListBox1.Items.Add(device.DeviceString.Trim & " / " & creator.DeviceString.Trim & " / " & device.DeviceName.Trim)
@@ -125,10 +124,9 @@ Public Class Form2
 
         devNum = 0
         While (EnumDisplayDevices(Nothing, devNum, device, 0))
-            EnumDisplayDevices(device.DeviceName, 0, creator, 0)
 
             ' monitor 세부정보 있으면서 드라이버 설치되었으면 선택리스트 만듬
-            If creator.DeviceString <> "" Then
+            If EnumDisplayDevices(device.DeviceName, 0, creator, 0) AndAlso creator.DeviceString <> "" Then
                 Form1.cfgMonitorArray.Add(device.DeviceString.Trim & " / " & creator.DeviceString.Trim & " / " & device.DeviceName.Trim)
                 Form1.cfgMonitorArrayDeviceName.Add(device.DeviceName.Trim)
             End If

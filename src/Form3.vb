@@ -36,6 +36,8 @@ Public Class Form3
         vertexs(6).Y = 56
 
         g.DrawPolygon(p, vertexs)
+        g.Dispose()
+        p.Dispose()
         Me.BackgroundImage = bmp
 
     End Sub

@@ -1,7 +1,8 @@
 /*
  * A stand-in for Windows' user32.dll on X11, for running AlneTor under Mono.
  * It holds only the functions the program imports, each doing its work on the X server:
- * the monitors (from USER32_MONITORS, "WxH+X+Y" each, else one monitor the size of the screen),
+ * the monitors (from USER32_MONITORS, "WxH+X+Y" each or "none" for an adapter output with no
+ * monitor attached, else one monitor the size of the screen),
  * the foreground window (the X input focus) and its move, and hotkeys (a key grab on the root
  * window; a press posts WM_HOTKEY to the registering window as Mono's _SWF_PostMessageAtom).
  * Build: gcc -shared -fPIC -o libuser32.so user32.c -lX11 -lpthread (and copy to libUser32.so).
@@ -48,7 +49,7 @@ typedef struct {
 
 typedef struct { int left, top, right, bottom; } RECT;
 
-typedef struct { int x, y, w, h; } monitor;
+typedef struct { int x, y, w, h; } monitor; /* w 0: no monitor attached */
 
 typedef struct {
     int used, id;
@@ -79,6 +80,7 @@ static int monitors(monitor *m)
         char *copy = strdup(spec), *save = NULL;
         for (char *tok = strtok_r(copy, " ,;", &save); tok && n < MAX_MONITORS; tok = strtok_r(NULL, " ,;", &save))
             if (sscanf(tok, "%dx%d+%d+%d", &m[n].w, &m[n].h, &m[n].x, &m[n].y) == 4) n++;
+            else if (!strcmp(tok, "none")) m[n++].w = 0;
         free(copy);
     }
     if (n == 0) {
@@ -104,22 +106,24 @@ static int monitor_index(const char *name, int count)
     return n - 1;
 }
 
-/* Adapters \\.\DISPLAY1.. with lpDevice NULL; with an adapter's name, its one monitor. */
+/* Adapters \\.\DISPLAY1.. with lpDevice NULL; with an adapter's name, its one monitor, if any.
+ * A failed call leaves *dd as it was. */
 int EnumDisplayDevices(const char *lpDevice, unsigned int iDevNum, DISPLAY_DEVICE *dd, unsigned int dwFlags)
 {
     monitor m[MAX_MONITORS];
     int count = monitors(m);
     (void)dwFlags;
-    memset(dd->DeviceName, 0, sizeof(DISPLAY_DEVICE) - sizeof(int));
     if (!lpDevice) {
         if ((int)iDevNum >= count) return 0;
+        memset(dd->DeviceName, 0, sizeof(DISPLAY_DEVICE) - sizeof(int));
         snprintf(dd->DeviceName, sizeof dd->DeviceName, "\\\\.\\DISPLAY%u", iDevNum + 1);
         snprintf(dd->DeviceString, sizeof dd->DeviceString, "X11 Display Adapter");
         dd->StateFlags = 1 | (iDevNum == 0 ? 4 : 0);
         return 1;
     }
     int i = monitor_index(lpDevice, count);
-    if (i < 0 || iDevNum != 0) return 0;
+    if (i < 0 || iDevNum != 0 || !m[i].w) return 0;
+    memset(dd->DeviceName, 0, sizeof(DISPLAY_DEVICE) - sizeof(int));
     snprintf(dd->DeviceName, sizeof dd->DeviceName, "%s\\Monitor0", lpDevice);
     snprintf(dd->DeviceString, sizeof dd->DeviceString, "X11 Monitor %dx%d", m[i].w, m[i].h);
     dd->StateFlags = 1;
@@ -132,7 +136,7 @@ int EnumDisplaySettings(const char *deviceName, int modeNum, DEVMODE *dm)
     int count = monitors(m);
     int i = monitor_index(deviceName, count);
     (void)modeNum;
-    if (i < 0) return 0;
+    if (i < 0 || !m[i].w) return 0;
     dm->dmPositionX = m[i].x;
     dm->dmPositionY = m[i].y;
     dm->dmPelsWidth = m[i].w;

@@ -19,9 +19,11 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub WithoutSavedOrderTheDialogListsTheLiveMonitorsOnce()
-        Dim main As Form1 = Start(ThreeMonitors)
+        ' A fourth adapter output has no monitor attached: it is neither listed nor counted.
+        Dim main As Form1 = Start(ThreeMonitors & ",none")
         Dim listed As Object() = Nothing
         Try
+            Assert.Equal(3, Form1.monitorCount)
             Settings(main, Sub(dialog)
                                listed = dialog.ListBox1.Items.Cast(Of Object).ToArray()
                                Assert.False(dialog.txtDual.Enabled)
