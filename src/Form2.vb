@@ -51,28 +51,28 @@ Public Class Form2
     ''' MonitorArray line per list entry in the on-screen order.
     ''' </summary>
     Private Sub config_save()
-        Dim WRITEMAN As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Form1.inipath, False)
+        Dim writer As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Form1.inipath, False)
         ' An empty box keeps the previous key, so clearing a box never erases a saved key.
         If txtDual.Text.Length > 0 Then Form1.cfgDualMonitorKey = txtDual.Text
         If txtNext.Text.Length > 0 Then Form1.cfgMultiMonitorNextKey = txtNext.Text
         If txtPrev.Text.Length > 0 Then Form1.cfgMultiMonitorPrevKey = txtPrev.Text
-        WRITEMAN.WriteLine("DualMonitorKey:" & Form1.cfgDualMonitorKey)
-        WRITEMAN.WriteLine("MultiMonitorPrevKey:" & Form1.cfgMultiMonitorPrevKey)
-        WRITEMAN.WriteLine("MultiMonitorNextKey:" & Form1.cfgMultiMonitorNextKey)
+        writer.WriteLine("DualMonitorKey:" & Form1.cfgDualMonitorKey)
+        writer.WriteLine("MultiMonitorPrevKey:" & Form1.cfgMultiMonitorPrevKey)
+        writer.WriteLine("MultiMonitorNextKey:" & Form1.cfgMultiMonitorNextKey)
 
-        WRITEMAN.WriteLine("")
+        writer.WriteLine("")
 
 
         ' The in-memory order is rebuilt from the list box so it matches what was just written.
         Form1.cfgMonitorArray.Clear()
         For a = 0 To ListBox1.Items.Count - 1
-            WRITEMAN.WriteLine("MonitorArray:" & ListBox1.Items(a).ToString())
+            writer.WriteLine("MonitorArray:" & ListBox1.Items(a).ToString())
             Form1.cfgMonitorArray.Add(ListBox1.Items(a).ToString())
 
 
         Next
 
-        WRITEMAN.Close()
+        writer.Close()
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -93,7 +93,7 @@ Public Class Form2
     Public Shared Sub show_display_devices()
         Dim devNum As Integer
         Dim device As New DISPLAY_DEVICE(0)
-        Dim creator As New DISPLAY_DEVICE(0)
+        Dim monitor As New DISPLAY_DEVICE(0)
         ' A Shared method has no Me, so this fills the default Form2 instance's list.
         Form2.ListBox1.Items.Clear()
 
@@ -103,10 +103,10 @@ Public Class Form2
         While (EnumDisplayDevices(Nothing, devNum, device, 0))
 
             ' monitor 세부정보 있으면서 드라이버 설치되었으면 선택리스트 만듬
-            If EnumDisplayDevices(device.DeviceName, 0, creator, 0) AndAlso creator.DeviceString <> "" Then
+            If EnumDisplayDevices(device.DeviceName, 0, monitor, 0) AndAlso monitor.DeviceString <> "" Then
                 ' The entry format is "adapter / monitor / device name". The saved file and
                 ' cfgMonitorArray store this same text.
-                Form2.ListBox1.Items.Add(device.DeviceString.Trim & " / " & creator.DeviceString.Trim & " / " & device.DeviceName.Trim)
+                Form2.ListBox1.Items.Add(device.DeviceString.Trim & " / " & monitor.DeviceString.Trim & " / " & device.DeviceName.Trim)
             End If
             devNum = devNum + 1
         End While
@@ -119,15 +119,15 @@ Public Class Form2
     Public Shared Sub show_display_devicesArray()
         Dim devNum As Integer
         Dim device As New DISPLAY_DEVICE(0)
-        Dim creator As New DISPLAY_DEVICE(0)
+        Dim monitor As New DISPLAY_DEVICE(0)
 
 
         devNum = 0
         While (EnumDisplayDevices(Nothing, devNum, device, 0))
 
             ' monitor 세부정보 있으면서 드라이버 설치되었으면 선택리스트 만듬
-            If EnumDisplayDevices(device.DeviceName, 0, creator, 0) AndAlso creator.DeviceString <> "" Then
-                Form1.cfgMonitorArray.Add(device.DeviceString.Trim & " / " & creator.DeviceString.Trim & " / " & device.DeviceName.Trim)
+            If EnumDisplayDevices(device.DeviceName, 0, monitor, 0) AndAlso monitor.DeviceString <> "" Then
+                Form1.cfgMonitorArray.Add(device.DeviceString.Trim & " / " & monitor.DeviceString.Trim & " / " & device.DeviceName.Trim)
                 Form1.cfgMonitorArrayDeviceName.Add(device.DeviceName.Trim)
             End If
             devNum = devNum + 1
