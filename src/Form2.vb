@@ -264,16 +264,16 @@ Public Class Form2
         e.IsInputKey = True
     End Sub
 
-    Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles ListBox1.MouseDoubleClick
+    Private Sub ListBox1_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles ListBox1.MouseDoubleClick
         Try
             If ListBox1.SelectedItems.Count = 1 Then
-                Dim a As String = ListBox1.SelectedItem.ToString
+                Dim item As String = ListBox1.SelectedItem.ToString
 
 
                 ' Removing by value drops the first equal entry, and re-adding puts it at the
                 ' bottom.
-                ListBox1.Items.Remove(a)
-                ListBox1.Items.Add(a)
+                ListBox1.Items.Remove(item)
+                ListBox1.Items.Add(item)
 
             End If
         Catch ex As Exception
