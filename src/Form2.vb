@@ -1,7 +1,5 @@
 Imports System.Runtime.InteropServices
 Imports System.IO
-Imports System.Drawing.Drawing2D
-Imports System.Threading
 
 
 Public Class Form2

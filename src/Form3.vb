@@ -1,6 +1,3 @@
-Imports System.Drawing.Drawing2D
-
-
 Public Class Form3
     Dim ccc As Color = Color.Blue
     Private Sub Form3_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
