@@ -154,10 +154,10 @@ Public Class Form2
         Public Sub New(ByVal flags As Integer)
             cb = 0
             StateFlags = flags
-            DeviceName = New String(Chr(32), 32)
-            DeviceString = New String(Chr(32), 128)
-            DeviceID = New String(Chr(32), 128)
-            DeviceKey = New String(Chr(32), 128)
+            DeviceName = New String(" "c, 32)
+            DeviceString = New String(" "c, 128)
+            DeviceID = New String(" "c, 128)
+            DeviceKey = New String(" "c, 128)
             cb = Marshal.SizeOf(Me)
         End Sub
     End Structure
