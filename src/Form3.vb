@@ -12,9 +12,8 @@ Public Class Form3
     Private Sub drawCursorOutline()
         Dim p As New Pen(outlineColor, 8)
 
-        Dim g As Graphics = Nothing
         Dim bmp As Bitmap = New Bitmap(Me.Width, Me.Height)
-        g = Graphics.FromImage(bmp)
+        Dim g As Graphics = Graphics.FromImage(bmp)
 
         Dim vertices(6) As System.Drawing.Point
         vertices(0).X = 4
